@@ -515,7 +515,7 @@ Public Class Form1
             Exit Sub
         End If
 
-        ds.Tables("DXCCprefix2").Clear()
+        ds.Clear()
         ' Stores distance and course for each row with coordinates; DrawCountries plots from these
         ' columns. ds2 is filled only in Form1_Load, so the map shows new values after the next
         ' start.
