@@ -72,7 +72,6 @@ Module DataBaseModule
          myDataAdapter = New MySqlDataAdapter
          myDataAdapter.SelectCommand = New MySqlCommand("select * from " & strTableName, myConnection)
          myDataAdapter.Fill(dataset, strTableName)
-         myConnection.Close()
 
          ' Fill adds to any table of this name already in the dataset, so rows loaded earlier
          ' count here too; False means either no rows or a caught exception.
@@ -85,6 +84,8 @@ Module DataBaseModule
          Debug.Print("[" & Now() & "]FillTable関数を実行中に例外発生(" & myEcp.Number & ") " & myEcp.Message)
       Catch ex As Exception
          Debug.Print("[" & Now() & "]FillTable関数を実行中に例外発生)" & ex.Message)
+      Finally
+         myConnection.Close()
       End Try
 
       Return flgRetCode
@@ -112,7 +113,6 @@ Module DataBaseModule
          ' "where id = 1" give "select id, name from customer where id = 1".
          myDataAdapter.SelectCommand = New MySqlCommand("select " & strItems & " from " & strTableName & " " & strConditions, myConnection)
          myDataAdapter.Fill(dataset, strTableName)
-         myConnection.Close()
 
          ' Same rule as FillTable: earlier rows in this table count, and False covers both an
          ' empty result and a caught exception.
@@ -125,6 +125,8 @@ Module DataBaseModule
          Debug.Print("[" & Now() & "]FillTable関数を実行中に例外発生(" & myEcp.Number & ") " & myEcp.Message)
       Catch ex As Exception
          Debug.Print("[" & Now() & "]FillTable関数を実行中に例外発生)" & ex.Message)
+      Finally
+         myConnection.Close()
       End Try
 
       Return flgRetCode

@@ -65,6 +65,9 @@ Public Class EventDrivenTcpClient
                'Raise the event with the data as a string
                RaiseEvent dataReceived(szData)
 
+           Else
+               ' the peer closed the connection: a new read would complete at once with no data
+               Exit Sub
            End If
 
            'allow us to read

@@ -53,8 +53,11 @@ Public Class Form1
                 Exit Do
             End If
             ' Each line is "[KEY]:value": the key is the text before the first colon and the value
-            ' everything after it. Unknown keys are ignored; a line without a colon, an empty one
-            ' included, throws and stops the constructor.
+            ' everything after it. Unknown keys and lines without a colon, empty ones included, are
+            ' ignored.
+            If InStr(str, ":") = 0 Then
+                Continue Do
+            End If
             Select Case str.Substring(0, InStr(str, ":") - 1)
                 Case "[USER]"
                     Usr = Mid(str, InStr(str, ":") + 1)
@@ -682,7 +685,15 @@ Public Class Form1
 
         'release resource
         drawFont.Dispose()
+        PP.Dispose()
+        P.Dispose()
+        pen_red.Dispose()
+        pen_preset.Dispose()
         g.Dispose()
+        ' the bitmap of the previous drawing is no longer shown
+        If PbGreatCircle.Image IsNot Nothing Then
+            PbGreatCircle.Image.Dispose()
+        End If
         PbGreatCircle.Image = bm
     End Sub
     ''' <summary>

@@ -24,6 +24,7 @@ Public Class Form2
         'SQL to replace data in the MyLocation table
         If Not ExecuteNonQuery(dbConn, strSQL) Then
             MsgBox("Error on while replacing data in MyLocation")
+            DataBaseModule.Close(dbConn)
             Exit Sub
         End If
 

@@ -79,6 +79,17 @@ Public Class RuleTests
         Assert.False(RC4.DataBaseModule.FillTablePartial(ds, "DXCCprefix2", "*", "where prefix = 'QQQ'", Form.strConn))
         Assert.True(RC4.DataBaseModule.FillTablePartial(ds, "DXCCprefix2", "country", "where prefix = 'QD'", Form.strConn))
         Assert.Equal(2, ds.Tables("DXCCprefix2").Rows.Count)
+        ' a failed select closes its connection, so the pool reuses it rather than opening more
+        Dim connections = Function()
+                              Using reader = Fx.Query("select count(*) from information_schema.processlist where user = substring_index(user(), '@', 1)")
+                                  reader.Read()
+                                  Return reader.GetInt32(0)
+                              End Using
+                          End Function
+        Dim before As Integer = connections()
+        Assert.False(RC4.DataBaseModule.FillTable(ds, "NoSuchTable", Form.strConn))
+        Assert.False(RC4.DataBaseModule.FillTablePartial(ds, "NoSuchTable", "*", "", Form.strConn))
+        Assert.InRange(connections(), 0, before)
     End Sub
 
     <Fact>
@@ -93,5 +104,19 @@ Public Class RuleTests
         Assert.False(client.connect("127.0.0.1", port))
         Assert.False(client.isConnected())
         Assert.Single(errors)
+    End Sub
+
+    <Fact>
+    Public Sub ClosedPeerEndsTheReads()
+        Dim client As New RC4.EventDrivenTcpClient
+        Dim server As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        server.Start()
+        Assert.True(client.connect("127.0.0.1", CType(server.LocalEndpoint, Net.IPEndPoint).Port))
+        server.AcceptTcpClient().Close()
+        server.Stop()
+        ' reading on after the close would keep a processor busy
+        Dim cpu As TimeSpan = Process.GetCurrentProcess().TotalProcessorTime
+        Threading.Thread.Sleep(1000)
+        Assert.InRange((Process.GetCurrentProcess().TotalProcessorTime - cpu).TotalMilliseconds, 0, 500)
     End Sub
 End Class
