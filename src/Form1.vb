@@ -226,7 +226,6 @@ Public Class Form1
     ''' with prefix "UA9" gives "UA9".
     ''' </summary>
     Private Sub AstrCheck(ByRef strAlias As String, ByVal prefix As String)
-        Dim temp As String = strAlias
         Dim prefixChar As Char() = prefix.ToCharArray
         Dim intPos As Integer
 
@@ -288,8 +287,6 @@ Public Class Form1
         '         Else if the prefix is past prefix type, modify alias with the second char of the prefix
 
         Dim strPrefix As String
-        Dim strCourse As String
-        Dim strDistance As String
         Dim course As Integer
         Dim distance As Integer
         Dim temp, i, j As Integer
@@ -348,11 +345,7 @@ Public Class Form1
         ' SEARCH: search USA, UA9/0, VK9, VU7
 
         Dim start As Integer
-        Dim strCourse As String
-        Dim strDistance As String
-        Dim country As String
 
-        country = ""
         ds.Clear()
         ' Packs the first three character codes into one number, two decimal places each, so the
         ' start/stop range check follows alphabetical order. "JA0" gives 74*10000 + 65*100 + 48 =
@@ -622,7 +615,7 @@ Public Class Form1
         mini_EP = New Point()
         Dim PP As New Pen(Color.Black, 5) 'sets the pen that will be used to draw on the bitmap (bm) the color and pen width
         Dim P As Pen = New Pen(Color.Black, 3)
-        Dim pen_red As Pen = New Pen(Color.Cyan, 11)
+        Dim pen_pointer As Pen = New Pen(Color.Cyan, 11)
         Dim pen_preset As Pen = New Pen(Color.Red, 2)
 
         Dim EOpen As New Rectangle(2, 2, (PbGreatCircle.Width - 4), (PbGreatCircle.Height - 4))
@@ -670,7 +663,7 @@ Public Class Form1
         ' The pointer ends 35 px inside the ring and is drawn after the countries so it stays on
         ' top; the thin white line over the wide cyan one gives an outlined pointer.
         Call endpoint(radius - 35, Azimuth, ORG, Ep)
-        g.DrawLine(pen_red, ORG, Ep)
+        g.DrawLine(pen_pointer, ORG, Ep)
 
         g.DrawLine(Pens.White, ORG, Ep)
 
@@ -687,7 +680,7 @@ Public Class Form1
         drawFont.Dispose()
         PP.Dispose()
         P.Dispose()
-        pen_red.Dispose()
+        pen_pointer.Dispose()
         pen_preset.Dispose()
         g.Dispose()
         ' the bitmap of the previous drawing is no longer shown
@@ -910,7 +903,7 @@ Public Class Form1
              & "  version 2.0  2014.3.10")
     End Sub
     ''' <summary>
-    ''' Messages go out exactly as given, with no terminator added.
+    ''' Messages go out as given on the serial port; the TCP client adds CR LF.
     ''' </summary>
     Private Sub SendData(ByVal msg As String)
         If (bTCPIP) Then
